@@ -18,6 +18,7 @@ Public Class RD2FlashUpload
     Private IsProgramming As Boolean = False
     Private IsModule As Boolean = False
     Private MLS As New MultiLanguageStrings
+    Private ad As New LanguageForm
 
     Private _FileName As String = "" 'HEX Filename Without path
     Private _Path As String = "" 'HEX Path
