@@ -247,7 +247,7 @@ Public Class RD2FlashUpload
         Dim i As Integer
         Status.Text = ""
         Try
-            SerialPort.ReadExisting()   ' Read any garabe that could be in serial port
+            If SerialPort.BytesToRead > 0 Then SerialPort.ReadExisting() ' Read any garabe that could be in serial port
             i = 0                       ' this will try to establish communication 
             ' The loop ends only after ten 'U' echoes or through a read timeout that lands in the
             ' Catch, so reaching the Return always gives True. A wrong byte does not reset the
