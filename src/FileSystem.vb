@@ -208,7 +208,7 @@ Public Class FileSystem
                 SetPath(CType(GetFullPath(), String))
             Else
                 s = CType(GetFullPath(), String)
-                If s.Chars(s.Length - 1) = "\" Then
+                If s.Chars(s.Length - 1) = "\" Or s.Chars(s.Length - 1) = "/" Then
                     s += p
                 Else
                     s = GetFullPath() & "\" & p
