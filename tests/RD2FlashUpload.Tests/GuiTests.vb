@@ -5,6 +5,7 @@ Imports Program = RD2FlashUpload.My
 
 ''' <summary>Start, language, settings and closing, through the real forms.</summary>
 Public Class GuiTests
+    Inherits FormTest
 
     <Fact>
     Public Sub StartOpensTheLanguageDialogAndContinueLeavesTheMainWindow()

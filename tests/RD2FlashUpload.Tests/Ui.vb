@@ -7,6 +7,18 @@ Imports MainForm = RD2FlashUpload.RD2FlashUpload
 ' The forms share the process's message loop, current directory and registry key.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
+''' <summary>Closes the windows a test leaves open, so a failed test does not leave its port
+''' open or its main window for the next test to find.</summary>
+Public MustInherit Class FormTest
+    Implements IDisposable
+
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            f.Close()
+        Next
+    End Sub
+End Class
+
 ''' <summary>
 ''' Drives the program's windows as a user does: modal windows are answered from a Windows Forms
 ''' timer while the code that opened them waits.
@@ -30,10 +42,16 @@ Friend Module Ui
         timer.Start()
     End Sub
 
-    ''' <summary>Starts the main window from the settings left by the last one (or none when
-    ''' fresh) and answers the language dialog with the given choice, English by default.</summary>
-    Public Function Start(Optional ByVal slovak As Boolean = False, Optional ByVal fresh As Boolean = True) As MainForm
-        If fresh Then Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(SettingsKey, False)
+    ''' <summary>Starts the main window with no settings (but the last HEX file's folder when one is
+    ''' given) and answers the language dialog with the given choice, English by default.</summary>
+    Public Function Start(Optional ByVal slovak As Boolean = False, Optional ByVal hexFolder As String = Nothing) As MainForm
+        Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(SettingsKey, False)
+        If hexFolder IsNot Nothing Then
+            Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(SettingsKey)
+                key.SetValue("HEXFileRoot", Path.GetPathRoot(hexFolder))
+                key.SetValue("HEXFilePath", hexFolder.Substring(Path.GetPathRoot(hexFolder).Length))
+            End Using
+        End If
         Dim main As New MainForm
         Answer(Of LanguageForm)(
             Sub(d)
