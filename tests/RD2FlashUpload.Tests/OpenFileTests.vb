@@ -30,6 +30,16 @@ Public Class OpenFileTests
         End Using
     End Function
 
+    ''' <summary>The folder that LoadHEX opens the dialog in, which is then cancelled.</summary>
+    Private Shared Function OpensAt(ByVal main As MainForm) As String
+        Dim shown As String = Nothing
+        LoadHex(main, Sub(d)
+                          shown = d.CurrentPath.Text
+                          d.ButtonCancel.PerformClick()
+                      End Sub)
+        Return shown
+    End Function
+
     Private Shared Sub Choose(ByVal dialog As OpenFile, ByVal entry As String)
         dialog.LBFsys.SelectedItem = entry
         dialog.ButtonGO.PerformClick()
@@ -85,6 +95,7 @@ Public Class OpenFileTests
         Assert.Equal(0, main.HexLines.Items.Count)
         main.Close()
     End Sub
+
     <Fact>
     Public Sub LoadFillsTheBufferShowsAndStoresTheFileAndClearEmptiesIt()
         Directory.CreateDirectory(Path.Combine(Folder, "fw"))
@@ -107,12 +118,7 @@ Public Class OpenFileTests
 
         main.ButtonLoadHEX.PerformClick()
         Assert.Equal(0, main.HexLines.Items.Count)
-        Dim opened As String = Nothing
-        LoadHex(main, Sub(d)
-                          opened = d.CurrentPath.Text
-                          d.ButtonCancel.PerformClick()
-                      End Sub)
-        Assert.Equal("..." & fw.Substring(fw.Length - 37), opened)
+        Assert.Equal("..." & fw.Substring(fw.Length - 37), OpensAt(main))
         main.Close()
     End Sub
 
@@ -144,12 +150,7 @@ Public Class OpenFileTests
                                                      End Sub)
         Assert.Equal({"Cannot load file : " & Folder & "\gone.hex"}, texts)
         Assert.Equal(0, main.HexLines.Items.Count)
-        Dim opened As String = Nothing
-        LoadHex(main, Sub(d)
-                          opened = d.CurrentPath.Text
-                          d.ButtonCancel.PerformClick()
-                      End Sub)
-        Assert.Equal("/", opened)
+        Assert.Equal("/", OpensAt(main))
         main.Close()
     End Sub
 #End Region
