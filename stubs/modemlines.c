@@ -48,7 +48,7 @@ static void toggle_mode(void)
 {
 	char path[4096];
 	mode_path(path, sizeof path);
-	if (in_program()) {
+	if (access(path, F_OK) == 0) {
 		unlink(path);
 	} else {
 		FILE *f = fopen(path, "w");

@@ -61,9 +61,9 @@ Public Class GuiTests
         Dim slovakOffered As Boolean = False
         Dim second As New MainForm
         Answer(Of LanguageForm)(Sub(d)
-                                                   slovakOffered = d.RBSlovak.Checked
-                                                   d.ButtonContinue.PerformClick()
-                                               End Sub)
+                                    slovakOffered = d.RBSlovak.Checked
+                                    d.ButtonContinue.PerformClick()
+                                End Sub)
         second.Show()
         Assert.True(slovakOffered)
         Assert.True(second.RBHWOther.Checked)

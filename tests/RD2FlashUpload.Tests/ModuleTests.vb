@@ -5,6 +5,7 @@ Imports MainForm = RD2FlashUpload.RD2FlashUpload
 ''' <summary>The serial jobs against the module stand-in on COM1, through the main window.</summary>
 Public Class ModuleTests
     Inherits FormTest
+
     Private Shared ReadOnly Firmware As String() = {":03000000020030CB", ":100030000102030405060708090A0B0C0D0E0F1038", ":02123400AA55B9", ":00000001FF"}
 
     ''' <summary>The flash image the module must hold after Firmware is programmed.</summary>
