@@ -133,8 +133,8 @@ Partial Public Class OpenFile
                 ' Strips the brackets, so "[fw]" opens "fw".
                 FSys.PathDown(temp.Substring(1, temp.Length - 2))
             End If
+            Me.Reload()
         End If
-        Me.Reload()
     End Sub
 
 End Class

@@ -99,21 +99,26 @@ Public Class OpenFileTests
     <Fact>
     Public Sub LoadFillsTheBufferShowsAndStoresTheFileAndClearEmptiesIt()
         Directory.CreateDirectory(Path.Combine(Folder, "fw"))
-        File.WriteAllLines(Path.Combine(Folder, "fw", "firmware.hex"), {":03000000020030CB", ":00000001FF"})
+        For Each name As String In {"firmware", "old", "other"}
+            File.WriteAllLines(Path.Combine(Folder, "fw", name & ".hex"), {":03000000020030CB", ":00000001FF", name})
+        Next
         ' The program joins the folders it enters with "\".
         Dim fw As String = Folder & "\fw"
+        Dim chosen As String = Nothing
         Dim main As MainForm = Start(hexFolder:=Folder)
         LoadHex(main, Sub(d)
                           Choose(d, "[fw]")
-                          Choose(d, "firmware.hex")
+                          ' The last of the three .hex rows, which follow "[\..]".
+                          chosen = Entries(d)(3)
+                          Choose(d, chosen)
                       End Sub)
-        Assert.Equal({":03000000020030CB", ":00000001FF"}, main.HexLines.Items.Cast(Of String))
-        Dim fullName As String = fw & "\firmware.hex"
+        Assert.Equal({":03000000020030CB", ":00000001FF", chosen.Replace(".hex", "")}, main.HexLines.Items.Cast(Of String))
+        Dim fullName As String = fw & "\" & chosen
         Assert.Equal("..." & fullName.Substring(fullName.Length - 32), main.HEXFileName.Text)
         Assert.Equal("Clear BUF", main.ButtonLoadHEX.Text)
         Assert.Equal("PROGRAM!", main.ButtonSEND.Text)
         Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(SettingsKey)
-            Assert.Equal({"/", fw.Substring(1), "firmware.hex"}, {key.GetValue("HEXFileRoot"), key.GetValue("HEXFilePath"), key.GetValue("HEXFileName")})
+            Assert.Equal({"/", fw.Substring(1), chosen}, {key.GetValue("HEXFileRoot"), key.GetValue("HEXFilePath"), key.GetValue("HEXFileName")})
         End Using
 
         main.ButtonLoadHEX.PerformClick()
