@@ -599,7 +599,8 @@ Public Class RD2FlashUpload
     End Sub
     Private Function IsDelay()
         Application.DoEvents()
-        Return IsTime
+        ' A window closed meanwhile has its timer stopped and disposed, so its close ends the wait.
+        Return IsTime Or IsDisposed
     End Function
 
     ''' <summary>

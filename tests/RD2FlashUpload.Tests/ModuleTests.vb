@@ -113,5 +113,31 @@ Public Class ModuleTests
         Assert.False(main.SerialPort.IsOpen)
         main.Close()
     End Sub
+
+    <Fact>
+    Public Sub ClosingTheWindowWhileProgrammingEndsTheRun()
+        Dim main As MainForm = Start()
+        main.ButtonOpen.PerformClick()
+        Dim closer As New Timer With {.Interval = 500, .Enabled = True}
+        AddHandler closer.Tick, Sub()
+                                    closer.Dispose()
+                                    main.Close()
+                                End Sub
+        ' Past five seconds the test ends each delay itself, so that a run still waiting on the
+        ' closed window's timer ends too, and fails.
+        Dim started As DateTime = DateTime.Now
+        Dim waitedTooLong As Boolean = False
+        Dim watchdog As New Timer With {.Interval = 50, .Enabled = True}
+        AddHandler watchdog.Tick, Sub()
+                                      If (DateTime.Now - started).TotalSeconds < 5 Then Return
+                                      waitedTooLong = True
+                                      GetType(MainForm).GetField("IsTime", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(main, True)
+                                  End Sub
+        Dim texts As List(Of String) = Send(main, Enumerable.Repeat(Firmware(1), 200).ToArray())
+        watchdog.Dispose()
+        Assert.False(waitedTooLong)
+        Assert.True(main.IsDisposed)
+        Assert.DoesNotContain("PROGRAM PROCES IS DONE - OK", texts)
+    End Sub
 #End Region
 End Class
