@@ -40,9 +40,9 @@ Public Class FileSystem
 
     Public Sub SetPath(ByVal p As String)
         _RootPath = System.IO.Directory.GetDirectoryRoot(p)
-        ' p must be at least as long as its root, or Substring throws. Example: "C:\Data\x" with
-        ' root "C:\" stores "\Data\x".
-        If _RootPath = p.Substring(0, _RootPath.Length) Then
+        ' Left takes a path shorter than its root, such as "\a" under "C:\", as it is. Example:
+        ' "C:\Data\x" with root "C:\" stores "\Data\x".
+        If _RootPath = Left(p, _RootPath.Length) Then
             _Filepath = p.Substring(_RootPath.Length - 1)
             ' This changes the process-wide current directory.
             System.IO.Directory.SetCurrentDirectory(_Filepath)
