@@ -635,7 +635,7 @@ Public Class RD2FlashUpload
         SessionKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\\TELVATIX\\DalsaDex\\RD2Download\\1.0", True)
         ' A missing key is first created and filled from the current control defaults, then read
         ' back below.
-        If SessionKey Is Nothing Then StoreSetup()
+        If SessionKey Is Nothing Then StoreSetup() Else SessionKey.Close()
 
         SessionKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\\TELVATIX\\DalsaDex\\RD2Download\\1.0", True)
         If SessionKey IsNot Nothing Then
@@ -676,6 +676,7 @@ Public Class RD2FlashUpload
         If SessionKey Is Nothing Then
             SessionKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("SOFTWARE\\TELVATIX\\DalsaDex\\RD2Download\\1.0")
         End If
+        SessionKey.Close()
 
         SessionKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\\TELVATIX\\DalsaDex\\RD2Download\\1.0", True)
         If SessionKey IsNot Nothing Then
