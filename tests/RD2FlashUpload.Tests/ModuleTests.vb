@@ -118,11 +118,7 @@ Public Class ModuleTests
     Public Sub ClosingTheWindowWhileProgrammingEndsTheRun()
         Dim main As MainForm = Start()
         main.ButtonOpen.PerformClick()
-        Dim closer As New Timer With {.Interval = 500, .Enabled = True}
-        AddHandler closer.Tick, Sub()
-                                    closer.Dispose()
-                                    main.Close()
-                                End Sub
+        Answer(Of MainForm)(Sub(m) m.Close())
         ' Past five seconds the test ends each delay itself, so that a run still waiting on the
         ' closed window's timer ends too, and fails.
         Dim started As DateTime = DateTime.Now
