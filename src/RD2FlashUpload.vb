@@ -18,7 +18,7 @@ Public Class RD2FlashUpload
     Private IsProgramming As Boolean = False
     Private IsModule As Boolean = False
     Private MLS As New MultiLanguageStrings
-    Private ad As New LanguageForm
+    Private LanguageDialog As New LanguageForm
 
     Private _FileName As String = "" 'HEX Filename Without path
     Private _Path As String = "" 'HEX Path
@@ -60,17 +60,17 @@ Public Class RD2FlashUpload
         LoadSetup()
         SetLanguage(MLS.GetLanguage)
 
-        ad.ShowDialog()
+        LanguageDialog.ShowDialog()
         ' The dialog's Slovak option sets "S" and anything else sets "E", replacing the language
         ' loaded from the settings.
-        If ad.RBSlovak.Checked Then SetLanguage("S") Else SetLanguage("E")
+        If LanguageDialog.RBSlovak.Checked Then SetLanguage("S") Else SetLanguage("E")
 
     End Sub
 
     'Sets GUI language
     Private Sub SetLanguage(ByVal lang As Char)
         MLS.SetLanguage = lang
-        ad.SetLanguage = lang
+        LanguageDialog.SetLanguage = lang
         OpenFile.SetLanguage = lang
 
         Me.Text = MLS("Form")
@@ -141,7 +141,7 @@ Public Class RD2FlashUpload
     End Sub
 #End Region
 #Region "Status at form closing"
-    Private Sub Form1_Closed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Closed
+    Private Sub RD2FlashUpload_Closed(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Closed
         If SerialPort.IsOpen = True Then
             SerialPort.Close()
         End If
@@ -152,7 +152,7 @@ Public Class RD2FlashUpload
 #End Region
 #Region "Open Serial Port"
     ' Open/Close button handler
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOpen.Click
+    Private Sub ButtonOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOpen.Click
         Try
             If SerialPort.IsOpen = False Then ' Open Port Prepare Module and Set I/O lines to hacking mode
                 ' Special procedure for Module to begin,
@@ -418,7 +418,7 @@ Public Class RD2FlashUpload
         End If
         Return False
     End Function
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSEND.Click
+    Private Sub ButtonSEND_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSEND.Click
         ' Set Progressing Status
         Dim hex As Boolean
         Dim PrgMsg As String = ""
@@ -614,7 +614,7 @@ Public Class RD2FlashUpload
         DelayTimer.Enabled = False
     End Sub
     'Tick homedler for delay timer 
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DelayTimer.Tick
+    Private Sub DelayTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DelayTimer.Tick
         IsTime = True
     End Sub
 #End Region
