@@ -69,7 +69,7 @@ Public Class FileSystem
     Public Function GetFullPath()
         ' Example: "\Data\x" becomes "Data\x", then "C:\Data\x" with root "C:\"; "\.." gives the
         ' root alone.
-        Dim s As String = CType(GetPurePath(CType(GetPath(), String)), String)
+        Dim s As String = GetPurePath(GetPath())
         s = _RootPath + s
         Return s
     End Function
@@ -114,7 +114,7 @@ Public Class FileSystem
                 s = s.Substring(3)
             End If
         End If
-        Dim ind As Integer = CType(IsSlash(s), Integer)
+        Dim ind As Integer = IsSlash(s)
         ' Index 0 means a leading slash or an empty string.
         If ind = 0 Then
             If s.Length > 1 Then
@@ -132,10 +132,10 @@ Public Class FileSystem
         If s.Substring(0, 3) = _DirUp Then
             s = s.Substring(3)
         End If
-        Dim ind As Integer = CType(IsSlash(s), Integer)
+        Dim ind As Integer = IsSlash(s)
         While ind < s.Length
             s = s.Remove(0, ind + 1)
-            ind = CType(IsSlash(s), Integer)
+            ind = IsSlash(s)
         End While
         Return s
     End Function
@@ -147,7 +147,7 @@ Public Class FileSystem
         Dim i As Integer = 0
         While Items.Count < j
             Dim s As String = System.IO.Directory.GetDirectories(GetPath)(i)
-            s = CType(GetPureFileName(s), String)
+            s = GetPureFileName(s)
             Items.Add("[" + s + "]")
             i += 1
             ' Stops once Items exceeds Limit and appends _LimitRow, so Items can hold Limit+1
@@ -167,7 +167,7 @@ Public Class FileSystem
         Dim i As Integer = 0
         While i < j
             Dim s As String = System.IO.Directory.GetFiles(GetPath)(i)
-            s = CType(GetPureFileName(s), String)
+            s = GetPureFileName(s)
             ' FileExt must be set first, empty meaning no filter. Example: ".bin" matches
             ' "FW.BIN"; a name equal to the extension is skipped.
             If FileExt.Length > 0 Then
@@ -200,14 +200,14 @@ Public Class FileSystem
 
     Public Sub PathDown(ByVal p As String)
         Dim s As String = ""
-        If GetPath = "\.." Then
+        If GetPath = _DirUp Then
             SetPath("\" + p)
         Else
             ' Choosing the limit row reloads the current folder instead of descending.
             If p = _LimitRow Then
-                SetPath(CType(GetFullPath(), String))
+                SetPath(GetFullPath())
             Else
-                s = CType(GetFullPath(), String)
+                s = GetFullPath()
                 If s.Chars(s.Length - 1) = "\" Or s.Chars(s.Length - 1) = "/" Then
                     s += p
                 Else
@@ -219,7 +219,7 @@ Public Class FileSystem
     End Sub
 
     Public Sub PathUp()
-        Dim s As String = CType(GetPath(), String)
+        Dim s As String = GetPath()
         If s <> _DirUp Then
             ' Example: "\Data\x" becomes "\Data", and "\Data" becomes "", which is stored as
             ' "\..".
