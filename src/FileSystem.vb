@@ -13,7 +13,6 @@ Public Class FileSystem
     Private _RootPath As String
     Private _Limit As Integer = 100
     Private _LimitRow As String
-    Private _s As String
     Private MLS As MultiLanguageStrings
     Private _Language As Char
 

@@ -7,7 +7,6 @@ Public Class MultiLanguageStrings
     Private _MLS_Codes As New ArrayList
     Private _MLS_E As New ArrayList
     Private _MLS_S As New ArrayList
-    Private i As Integer
 
 
     Public WriteOnly Property SetLanguage() As Char
